@@ -1,0 +1,50 @@
+Partial Class fmAP402
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents pnlBottom As System.Windows.Forms.Panel
+    Friend WithEvents pnlTop As System.Windows.Forms.Panel
+    Friend WithEvents pnlMain As System.Windows.Forms.Panel
+    Friend WithEvents C1SizerLight1 As C1.Win.C1Sizer.C1SizerLight
+    Friend WithEvents lblTitle As System.Windows.Forms.Label
+    Friend WithEvents cmdExit As System.Windows.Forms.Button
+    Friend WithEvents lblMode As System.Windows.Forms.Label
+    Friend WithEvents lblDate As System.Windows.Forms.Label
+    Friend WithEvents lblProgID As System.Windows.Forms.Label
+    Friend WithEvents lblMsg As System.Windows.Forms.Label
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents TabPage As C1.Win.C1Command.C1DockingTab
+    Friend WithEvents pag1 As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents fgOrder As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents pag2 As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents cmdAutoOrder As System.Windows.Forms.Button
+    Friend WithEvents cmdShowOrder As System.Windows.Forms.Button
+    Friend WithEvents cmdClear As System.Windows.Forms.Button
+    Friend WithEvents chkNotPrintByZero As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdPrintTM As System.Windows.Forms.Button
+    Friend WithEvents cmdPrintA As System.Windows.Forms.Button
+    Friend WithEvents cmdGetData As System.Windows.Forms.Button
+    Friend WithEvents cmdSendBHQ As System.Windows.Forms.Button
+    Friend WithEvents cmdFTPLoadOrder As System.Windows.Forms.Button
+    Friend WithEvents cmdCopyOrder As System.Windows.Forms.Button
+    Friend WithEvents cmdSetTime As System.Windows.Forms.Button
+    Friend WithEvents cmdSaveOrder As System.Windows.Forms.Button
+    Friend WithEvents cmdPrint As System.Windows.Forms.Button
+    Friend WithEvents chkCollapsed As System.Windows.Forms.CheckBox
+    Friend WithEvents txtBatchCount As System.Windows.Forms.TextBox
+    Friend WithEvents lbl102 As System.Windows.Forms.Label
+    Friend WithEvents lblLastPOTime As System.Windows.Forms.TextBox
+    Friend WithEvents txtOrderDate As System.Windows.Forms.TextBox
+    Friend WithEvents lbl101 As System.Windows.Forms.Label
+    Friend WithEvents cmdPrintRptF As System.Windows.Forms.Button
+    Friend WithEvents txtQryDate As System.Windows.Forms.TextBox
+    Friend WithEvents lbl201 As System.Windows.Forms.Label
+    Friend WithEvents chkTimeNoTotal As System.Windows.Forms.CheckBox
+    Friend WithEvents chkPrintSelect As System.Windows.Forms.CheckBox
+    Friend WithEvents chkPrintSkip0 As System.Windows.Forms.CheckBox
+    Friend WithEvents fgType As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents fgOrderFile As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents fgTemp As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents fgProdRpt As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents fg0 As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents chkNoKPTypeB As System.Windows.Forms.CheckBox
+End Class
