@@ -268,11 +268,6 @@ ErrorHandler:
         Handles cmdSaveOrder.Click
         On Error GoTo ErrorHandler
         lblMsg.Text = ""
-        ' The button is disabled while saving to block a second click. DoEvents lets the cleared
-        ' message and the disabled button repaint first.
-        cmdSaveOrder.Enabled = False
-        DoEvents()
-
         Dim vOrderDate As Object = Trim(txtOrderDate.Text)
         If Not IsDate(vOrderDate) Then
             vMsg = _T("日期格式錯誤", "")
@@ -287,15 +282,20 @@ ErrorHandler:
                 Exit Sub
             End If
 
-            ' The times are compared as text, so the Tag must use the same zero-padded hh:mm
+            ' The times are compared as text, so the Tag must use the same zero-padded HH:mm
             ' layout.
-            If Format(Now, "hh:mm") > lblLastPOTime.Tag Then
+            If Format(Now, "HH:mm") > lblLastPOTime.Tag Then
                 vMsg = _T("訂貨時間不能超過:", "") & lblLastPOTime.Text
                 frmMsg.ShowMsg(vMsg, "", False)
                 Exit Sub
             End If
         End If
 
+
+        ' The button is disabled while saving to block a second click. DoEvents lets the cleared
+        ' message and the disabled button repaint first.
+        cmdSaveOrder.Enabled = False
+        DoEvents()
 
         Dim vFile As Object = App.Path & "\..\DAT"
         vFile = AddBackslash(vFile, "\")

@@ -45,7 +45,7 @@ Partial Public Class fmAP402
 
             ' The order number is the date, then "S", then the batch suffix. Batch 3 gets a number
             ' ending in "S-3", so it stays unique per date and batch.
-            vOrder = bmBase.FormatFS(pvOrderDate, "yyMMDD") & "S" & vService
+            vOrder = bmBase.FormatFS(pvOrderDate, "yyMMdd") & "S" & vService
 
 
             ' The total covers every row, including rows marked "T". Non-numeric cells count as 0
@@ -228,7 +228,7 @@ ErrorHandler:
             oH.POSID = gPOSID
             ' The production ID is "P", the date, "S" and a two-digit batch number, so batch 3
             ' ends in "S03".
-            oH.ProdID = "P" & Format(pvOrderDate, "yyMMdd") & "S" & Format(vi - FGORDER_Qty, "00")
+            oH.ProdID = "P" & bmBase.FormatFS(pvOrderDate, "yyMMdd") & "S" & Format(vi - FGORDER_Qty, "00")
 
             ' The production time is read from the header cell of the batch column, which the
             ' set-time button writes as HH:MM.

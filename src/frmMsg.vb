@@ -13,6 +13,12 @@ Public Class frmMsg
         AcceptButton = cmdOK
     End Sub
 
+    ''' <summary>Shows the dialog; as in .NET, the last answer is cleared first (Mono keeps it).</summary>
+    Public Shadows Function ShowDialog() As DialogResult
+        DialogResult = DialogResult.None
+        Return MyBase.ShowDialog()
+    End Function
+
     Public Sub ShowMsg(ByVal pvMsg As String, Optional ByVal pvTitle As String = "", Optional ByVal pvOption As Boolean = False)
         lblMsg.Text = pvMsg
         ShowDialog()
