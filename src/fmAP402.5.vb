@@ -444,6 +444,82 @@ L1:
         Resume Next
     End Sub
 
+    ''' <summary>
+    ''' Downloads from HQ's FTP server the PO file of each batch order of the order date, as
+    ''' cmdSendBHQ names them, and puts their quantities into the batch columns with the row
+    ''' totals; 確認寫入 then saves them.
+    ''' </summary>
+    Private Sub cmdFTPLoadOrder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFTPLoadOrder.Click
+        Dim tmpFTP As FitsFTP
+        Dim vStr As String = ""
+        Dim vFileName, vFile As String
+        Dim vFtpHost, vFtpUser, vFtpDir As String
+        Dim vSec As String
+        Dim vField
+        Dim i, J, K
+
+        On Error GoTo L1
+
+        vSec = "BKSENDBHQ"
+        vFtpHost = GetSetting(vSec, "FTP", "FtpHostIP")
+        vFtpUser = GetSetting(vSec, "FTP", "FtpUserName")
+        vFtpDir = GetSetting(vSec, "FTP", "SendDir")
+        If vFtpHost = "" Then
+            vStr = _T("沒有設定訂單上傳主機", "")
+            frmMsg.ShowMsg(vStr, "", False)
+            GoTo L0
+        End If
+        If vFtpUser = "" Then
+            vStr = _T("沒有設定訂單上傳帳號", "")
+            frmMsg.ShowMsg(vStr, "", False)
+            GoTo L0
+        End If
+
+        Me.Enabled = False
+        DoEvents()
+
+        LoadItem()
+        vFileName = AddBackslash(App.Path & "\..\DAT", "\")
+        tmpFTP = New FitsFTP(vFtpHost, vFtpUser, GetSetting(vSec, "FTP", "FtpPassword"), "", "")
+        Call tmpFTP.Open()
+        If vFtpDir <> "" Then tmpFTP.ChDir(vFtpDir)
+
+        ' Batch i's order is yyMMddS-i; a file not on the server is named and skipped.
+        For i = FGORDER_Qty + 1 To fgOrder.Cols - 1
+            vFile = "PO" & FormatFS(Trim(txtOrderDate.Text), "yyMMdd") & "S-" & (i - FGORDER_Qty) & "_" & gStoreID & ".txt"
+            If Not tmpFTP.GetFile(vFile, vFileName & vFile, vStr) Then
+                DisplblMsg(lblMsg, vFile & ":" & vStr, 0)
+                Continue For
+            End If
+            ' Each line is OrderNo, ListNo, TypeNo, ItemName, Qty, Price, Amt (GenPOFile).
+            For Each vLine In IO.File.ReadAllLines(vFileName & vFile)
+                vField = Split(vLine, ",")
+                J = fgOrder.FindRow(vField(3), 1, 4)
+                If J > 0 Then fgOrder(J, i) = ValFS(vField(4))
+            Next
+        Next
+        tmpFTP.Close()
+
+        For J = 1 To fgOrder.Rows - 1
+            If fgOrder.RowData(J) <> "T" Then
+                K = 0
+                For i = FGORDER_Qty + 1 To fgOrder.Cols - 1
+                    K = K + Val(fgOrder.Item(J, i))
+                Next
+                If K <> 0 Then fgOrder.Item(J, FGORDER_Qty) = K
+            End If
+        Next
+L0:
+        On Error Resume Next
+        Me.Enabled = True
+        Exit Sub
+L1:
+        ErrorProc("cmdFTPLoadOrder_Click")
+        GoTo L0
+
+        Resume Next
+    End Sub
+
     Private Sub cmdPrintA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintA.Click
 
     End Sub

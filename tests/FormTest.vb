@@ -137,10 +137,10 @@ Public MustInherit Class FormTest
         Return -1
     End Function
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
         If Form IsNot Nothing Then Form.Dispose()
         For Each s In Enumerable.Reverse(mSettings)
-            If s(3) Is Nothing Then DeleteSetting(s(0), s(1), s(2)) Else SaveSetting(s(0), s(1), s(2), s(3))
+            If s(3) = "" Then DeleteSetting(s(0), s(1), s(2)) Else SaveSetting(s(0), s(1), s(2), s(3))
         Next
     End Sub
 
