@@ -66,6 +66,15 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub BatchCount_StoresANumberAndEndsTheProgram_NextStartHasThatManyBatches()
+        Open()
+        Assert.Equal("修改次數後,程式需重新啟動" & vbLf & "exit 0", ChildProcess.RunChild("batch", "3"))
+        Assert.Equal({"3"}, Rows("SELECT ParamValue FROM SysParam WHERE ParamName = 'BatchCount'"))
+        Reopen()
+        Assert.Equal(14, Form.fgOrder.Cols)
+    End Sub
+
+    <Fact>
     Public Sub BatchCount_RefusesZero()
         Open()
         Assert.Equal({"", "輸入錯誤"}, WithDialogs(Sub() Raise(Form.txtBatchCount, "OnDoubleClick"), Typed("0"), OK))
