@@ -12,6 +12,7 @@ Public MustInherit Class FormTest
 
     Protected Form As fmAP402
     Private mSettings As New List(Of String())
+    Private mDatabases As New List(Of String)
 
     Protected Shared ReadOnly Tomorrow As String = Format(Today.AddDays(1), "yyyy-MM-dd")
     Protected Shared ReadOnly TodayText As String = Format(Today, "yyyy-MM-dd")
@@ -26,6 +27,7 @@ Public MustInherit Class FormTest
     Protected Function Open(Optional ByVal pvSQL As String = "") As fmAP402
         Dim db = Path.Combine(Path.GetTempPath(), "ap402-" & Guid.NewGuid().ToString("N") & ".db")
         Dim here = AppDomain.CurrentDomain.BaseDirectory
+        mDatabases.Add(db)
         Using cn As New SqliteConnection("Data Source=" & db)
             cn.Open()
             Using cmd As New SqliteCommand(File.ReadAllText(Path.Combine(here, "schema.sql")) &
@@ -139,6 +141,8 @@ Public MustInherit Class FormTest
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
         If Form IsNot Nothing Then Form.Dispose()
+        If goFC IsNot Nothing Then goFC.Close()
+        mDatabases.ForEach(AddressOf File.Delete)
         For Each s In Enumerable.Reverse(mSettings)
             If s(3) = "" Then DeleteSetting(s(0), s(1), s(2)) Else SaveSetting(s(0), s(1), s(2), s(3))
         Next

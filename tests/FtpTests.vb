@@ -95,6 +95,7 @@ Public Class FtpTests
 
     Public Overrides Sub Dispose()
         If mServer IsNot Nothing Then mServer.Kill()
+        If Directory.Exists(mRoot) Then Directory.Delete(mRoot, True)
         MyBase.Dispose()
     End Sub
 
