@@ -1,8 +1,8 @@
 Imports System.Net
 
 ''' <summary>
-''' An FTP session with HQ's server through the framework's FtpWebRequest. The host may carry a
-''' port ("127.0.0.1:2121").
+''' An FTP session with HQ's server through the framework's FTP client (FtpWebRequest). The host
+''' may carry a port ("127.0.0.1:2121").
 ''' </summary>
 Public Class FitsFTP
 
@@ -16,18 +16,17 @@ Public Class FitsFTP
         mDir = ""
     End Sub
 
-    Private Function Request(ByVal pvFile As String, ByVal pvMethod As String) As FtpWebRequest
-        Dim rq = CType(WebRequest.Create("ftp://" & mHost & "/" & If(mDir = "", "", mDir & "/") & pvFile), FtpWebRequest)
-        rq.Method = pvMethod
-        rq.Credentials = mLogin
-        rq.UsePassive = True
-        rq.KeepAlive = False
-        Return rq
+    Private Function Address(ByVal pvFile As String) As String
+        Return "ftp://" & mHost & "/" & If(mDir = "", "", mDir & "/") & pvFile
     End Function
 
     ''' <summary>Logs in; a refused login or an unreachable server raises the error.</summary>
     Public Sub Open()
-        Request("", WebRequestMethods.Ftp.PrintWorkingDirectory).GetResponse().Close()
+        Dim rq = CType(WebRequest.Create(Address("")), FtpWebRequest)
+        rq.Method = WebRequestMethods.Ftp.PrintWorkingDirectory
+        rq.Credentials = mLogin
+        rq.KeepAlive = False
+        rq.GetResponse().Close()
     End Sub
 
     ''' <summary>Sets the remote folder of the files sent and fetched.</summary>
@@ -37,25 +36,18 @@ Public Class FitsFTP
 
     ''' <summary>Uploads a file; False, with the reason in pvMsg, when it fails.</summary>
     Public Function PutFile(ByVal pvLocal As String, ByVal pvRemote As String, ByRef pvMsg As String) As Boolean
-        Try
-            Dim rq = Request(pvRemote, WebRequestMethods.Ftp.UploadFile)
-            Dim data = IO.File.ReadAllBytes(pvLocal)
-            Using s = rq.GetRequestStream()
-                s.Write(data, 0, data.Length)
-            End Using
-            rq.GetResponse().Close()
-            Return True
-        Catch ex As Exception
-            pvMsg = ex.Message
-            Return False
-        End Try
+        Return Transfer(Sub(wc) wc.UploadFile(Address(pvRemote), pvLocal), pvMsg)
     End Function
 
     ''' <summary>Downloads a file; False, with the reason in pvMsg, when it fails.</summary>
     Public Function GetFile(ByVal pvRemote As String, ByVal pvLocal As String, ByRef pvMsg As String) As Boolean
+        Return Transfer(Sub(wc) wc.DownloadFile(Address(pvRemote), pvLocal), pvMsg)
+    End Function
+
+    Private Function Transfer(ByVal pvWork As Action(Of WebClient), ByRef pvMsg As String) As Boolean
         Try
-            Using rs = Request(pvRemote, WebRequestMethods.Ftp.DownloadFile).GetResponse(), fs = IO.File.Create(pvLocal)
-                rs.GetResponseStream().CopyTo(fs)
+            Using wc As New WebClient With {.Credentials = mLogin}
+                pvWork(wc)
             End Using
             Return True
         Catch ex As Exception
