@@ -15,6 +15,8 @@ Public MustInherit Class FormTest
     Private mDatabases As New List(Of String)
 
     Protected Shared ReadOnly Tomorrow As String = Format(Today.AddDays(1), "yyyy-MM-dd")
+    ''' <summary>Tomorrow as order numbers begin with it.</summary>
+    Protected Shared ReadOnly Day1 As String = Format(Today.AddDays(1), "yyMMdd")
     Protected Shared ReadOnly TodayText As String = Format(Today, "yyyy-MM-dd")
     Protected Shared ReadOnly DatFolder As String = Path.GetFullPath(Path.Combine(bmBase.App.Path, "..", "DAT"))
 

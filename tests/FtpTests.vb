@@ -6,7 +6,6 @@ Public Class FtpTests
 
     Private mServer As Process
     Private ReadOnly mRoot As String = Path.Combine(Path.GetTempPath(), "ap402ftp-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly Day1 As String = Format(Today.AddDays(1), "yyMMdd")
 
     Private Shared Function FreePort() As Integer
         Dim l As New Sockets.TcpListener(IPAddress.Loopback, 0)

@@ -2,7 +2,6 @@
 Public Class SaveTests
     Inherits FormTest
 
-    Private ReadOnly Day1 As String = Format(Today.AddDays(1), "yyMMdd")
 
     Private Function Save(ByVal ParamArray answers() As Action(Of Form)) As List(Of String)
         Return WithDialogs(Sub() Raise(Form.cmdSaveOrder, "OnClick"), answers)
