@@ -2,7 +2,7 @@
 Public Class frmDate
     Inherits frmMsg
 
-    Friend calDate As New MonthCalendar With {.Dock = DockStyle.Top, .MaxSelectionCount = 1}
+    Friend calDate As New MonthCalendar With {.Dock = DockStyle.Top, .MaxSelectionCount = 1, .Font = New Font("新細明體", 12.0!)}
     Friend cmdCancel As New Button With {.Text = "取消", .Dock = DockStyle.Bottom, .Height = 40, .DialogResult = DialogResult.Cancel}
 
     ''' <summary>The date last picked, as gCalendar text.</summary>
