@@ -433,7 +433,8 @@ ErrorHandler:
         ' CreationTime is the file's creation time, not the build date shown at startup.
         fiTemp = My.Computer.FileSystem.GetFileInfo(vST & "\" & vEXEFILE)
         vTime = fiTemp.CreationTime
-        Dim tip As New ToolTip
+        ' One tip serves every click, so clicks do not pile up tips on the label.
+        Static tip As New ToolTip
         tip.SetToolTip(lblProgID, vTime)
 
 ExitHandler:

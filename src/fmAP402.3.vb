@@ -83,9 +83,10 @@ Partial Public Class fmAP402
                     vOrderNo = mRs("OrderNo") & ""          '到貨批次訂單
                     '-- 當天送貨次數  7點 9點 11點 ....       0       1       2       3    ....
                     i = ValFS(RightFS(vOrderNo, 1)) - 1       '訂單號最後一碼即為第?次到貨, - 1 為第 i 陣列
-                    ' The last digit of the order number gives the delivery slot. Slots beyond the
-                    ' batch count are dropped from both the row and the day total.
-                    If i <= UBound(PO, 1) Then
+                    ' The last digit of the order number gives the delivery slot. Slots outside the
+                    ' batch count, as from an order number ending in 0 or in no digit, are dropped
+                    ' from both the row and the day total.
+                    If i >= 0 And i <= UBound(PO, 1) Then
                         PO(i) = vPOQty
                         vSumQty = vSumQty + vPOQty
                     End If
@@ -307,14 +308,15 @@ ErrorHandler:
         End If
 
         Call fgOrder.SaveGrid(vFile, C1.Win.C1FlexGrid.FileFormatEnum.TextComma)
-        ' Purchase records are written only after the grid file has been saved.
-        Call WritePO(vOrderDate, gStoreID)
+        ' Purchase records are written only after the grid file has been saved. A failed write
+        ' ends the save here, with its own message, and the save is not reported.
+        If Not WritePO(vOrderDate, gStoreID) Then GoTo ExitHandler
 
 
         vMsg = _T("是否要自動將生產計劃/訂貨量寫入", "") & txtOrderDate.Text & _T("的生產資料內", "")
         If frmSure.ShowMsg(vMsg, "", True) Then
             ' Production records are written only when the user confirms.
-            Call WriteProd(vOrderDate, gStoreID)
+            If Not WriteProd(vOrderDate, gStoreID) Then GoTo ExitHandler
         End If
 
         vMsg = _T("已存檔", "")
@@ -323,10 +325,12 @@ ErrorHandler:
 
 ExitHandler:
         On Error Resume Next
+        cmdSaveOrder.Enabled = True
         Exit Sub
 ErrorHandler:
+        ' A failing step, such as the grid file, ends the save: nothing after it is written.
         ErrorProc("cmdSaveOrder_Click")
-        Resume Next
+        Resume ExitHandler
     End Sub
 
 

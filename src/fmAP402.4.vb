@@ -312,7 +312,7 @@ ErrorHandler:
                     End If
 
                     oI.Amt = vNum * vPrice
-                    oI.ItemCode = ""
+                    oI.ItemCode = vItemCode
                     oI.ItemName = vItemName
                     oI.ItemType = vItemType
                     oI.ListNo = vList

@@ -301,7 +301,7 @@ L1:
         vNew = UCase(Trim(fgOrder.EditText))
 
         Select Case e.Col
-            Case FGORDER_Qty
+            Case FGORDER_Qty To fgOrder.Cols - 1
                 If fgOrder.RowData(e.Row) = "T" Then GoTo L0
                 If Not IsNumeric(vNew) Then
                     vMsg = _T("必需為數字", "")
@@ -334,6 +334,7 @@ L1:
         Dim vFullFile, vFile As String
         Dim vOrderDate
         Dim vPassMode As String
+        Dim vFail As String = ""
 
         On Error GoTo L1
 
@@ -358,8 +359,8 @@ L1:
             GoTo L0
         End If
 
-        ' From here on, errors no longer jump to L1. A failing file or FTP step carries on with
-        ' the next statement.
+        ' From here on, errors no longer jump to L1. A failing file step carries on with the next
+        ' statement; a failed FTP login ends the upload, and a file not sent is named at the end.
         On Error Resume Next
 
         vArr = ""
@@ -409,6 +410,12 @@ L1:
 
         tmpFTP = New FitsFTP(vFtpHost, vFtpUser, vFtpPass, "", "")
         Call tmpFTP.Open()
+        If Err.Number <> 0 Then
+            vStr = _T("FTP連線失敗:", "") & Err.Description
+            frmMsg.ShowMsg(vStr, "", False)
+            WriteLog(vStr)
+            GoTo L0
+        End If
 
         vStr = _T("FTP連線OK", "")
         DisplblMsg(lblMsg, vStr, 0)
@@ -420,6 +427,7 @@ L1:
         For Each T In vArr
             ' When PutFile returns False, the text shown is whatever vStr holds after the call.
             If tmpFTP.PutFile(vFileName & "\" & T, T, vStr) = False Then
+                vFail = vFail & vbCrLf & T & ":" & vStr
             Else
                 vStr = _T("上傳OK", "")
             End If
@@ -430,6 +438,7 @@ L1:
         tmpFTP.Close()
 
         vStr = _T("PO檔傳送完成", "")
+        If vFail <> "" Then vStr = _T("PO檔傳送失敗:", "") & Mid(vFail, 3)
         frmMsg.ShowMsg(vStr, "", False)
 L0:
         On Error Resume Next

@@ -102,9 +102,9 @@ Partial Public Class fmAP402
         STitleFG = STitleFG & "|" & dField & "|"
         STitle2 = STitle2 & _T("|殘量|產量|產值")
 
-        ' Table width checked against the printable width. E.g. 4 slots give 2250 + 4*1350 + 1500
-        ' + 1 = 9151.
-        iCol = 2250 + (fg0.Rows - 1) * 1350 + 1500 + 1
+        ' Table width checked against the printable width. E.g. 4 slots give 2250 + 500 + 4*1350
+        ' + 1500 + 1 = 9651.
+        iCol = 2250 + 500 + (fg0.Rows - 1) * 1350 + 1500 + 1
 
         ' With TableSep set below, "|" splits cells and ";" ends a row. Every row string must end
         ' with ";", and no cell text may contain either character.

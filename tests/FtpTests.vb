@@ -59,6 +59,8 @@ Public Class FtpTests
         Next
         Assert.Equal($"{Day1}S-1,1,1,紅豆麵包,4,25,100", File.ReadAllText(Path.Combine(mRoot, "po", PoFile(1))).Trim())
         Assert.True(Form.Enabled)
+        Setting("BKSENDBHQ", "FTP", "SendDir", "nodir")
+        Assert.StartsWith("PO檔傳送失敗:" & PoFile(1) & ":", Assert.Single(Send()))
         NoErrorLogged()
     End Sub
 
@@ -81,9 +83,8 @@ Public Class FtpTests
         Form.txtOrderDate.Text = TodayText
         Assert.Empty(Send())
         Form.txtOrderDate.Text = Tomorrow
-        Assert.Equal({"PO檔傳送完成"}, Send())
-        Assert.StartsWith(PoFile(2) & ":", Form.lblMsg.Text)
-        Assert.NotEqual(PoFile(2) & ":上傳OK", Form.lblMsg.Text)
+        Assert.StartsWith("FTP連線失敗:", Assert.Single(Send()))
+        Assert.NotEqual("FTP連線OK", Form.lblMsg.Text)
         Assert.True(Form.Enabled)
         Setting("BKSENDBHQ", "FTP", "FtpUserName", "")
         Assert.Equal({"沒有設定訂單上傳帳號"}, Send())

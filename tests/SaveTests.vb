@@ -71,4 +71,16 @@ Public Class SaveTests
         NoErrorLogged()
     End Sub
 
+    <Fact>
+    Public Sub Save_StopsWhenTheGridFileCannotBeWritten()
+        Open()
+        TypeCell(RowOf("紅豆麵包"), 11, "2")
+        Directory.Delete(DatFolder, True)
+        Assert.Empty(Save())
+        Assert.Equal("", Form.lblMsg.Text)
+        Assert.Empty(Rows("SELECT * FROM po_h"))
+        Assert.True(Form.cmdSaveOrder.Enabled)
+        Assert.Contains("cmdSaveOrder_Click", File.ReadAllText(gERRFile))
+    End Sub
+
 End Class
