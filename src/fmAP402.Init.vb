@@ -284,32 +284,32 @@ ErrorHandler:
         vSQL = vSQL & " Order by t.TypeNo , m.ItemNo "
 
         Dim rs As FitsRS
-        Dim vTypeName As Object
-        Dim vItemName, vTypeNo1, vItemCode, vKPType, vRemark, vLine As String
-        Dim cTypeName, vItemNo, vPriceCap, vST As Object
+        Dim vTypeNameOld As Object
+        Dim vTypeName, vItemName, vKPType, vItemType, vRemark, vLine As String
+        Dim vItemNo, vTypeNo, vPriceCap, vItemCode As Object
         Dim i, vPrice1 As Integer
         rs = goFC.Execute(vSQL, 0)
 
         FGLoad(fgTemp, rs)
-        vTypeName = ""
+        vTypeNameOld = ""
         ' Row 0 is the header, so data starts at row 1.
         For i = 1 To fgTemp.Rows - 1
-            vItemNo = fgTemp.Item(i, 0)
-            vItemName = fgTemp.Item(i, 1)
-            cTypeName = fgTemp.Item(i, 2)
-            vTypeNo1 = fgTemp.Item(i, 3)
+            vTypeNo = fgTemp.Item(i, 0)
+            vTypeName = fgTemp.Item(i, 1)
+            vItemNo = fgTemp.Item(i, 2)
+            vItemName = fgTemp.Item(i, 3)
             vPriceCap = fgTemp.Item(i, 4)
             vPrice1 = fgTemp.Item(i, 5)
-            vItemCode = fgTemp.Item(i, 6)
-            vKPType = fgTemp.Item(i, 7)
-            vST = fgTemp.Item(i, 8)
+            vKPType = fgTemp.Item(i, 6)
+            vItemType = fgTemp.Item(i, 7)
+            vItemCode = fgTemp.Item(i, 8)
             vRemark = fgTemp.Item(i, 9)
 
             ' A header row is added each time column 1 changes from the previous row. The
             ' query sorts by TypeNo, so each group's rows arrive together. An empty column-1
             ' value adds a header before every such row.
-            If vTypeName = "" Or vTypeName <> vItemName Then
-                fgOrder.AddItem(vItemName)
+            If vTypeNameOld = "" Or vTypeNameOld <> vTypeName Then
+                fgOrder.AddItem(vTypeName)
                 fgOrder.IsSubtotal(fgOrder.Rows - 1) = True
                 fgOrder.RowOutlineLevel(fgOrder.Rows - 1) = 1
                 ' "T" marks a group header row. Item rows carry their remark in RowData
@@ -318,22 +318,22 @@ ErrorHandler:
                 fgOrder.Cell(CellPropertySettings.flexcpBackColor, _
                              fgOrder.Rows - 1, 0, _
                              fgOrder.Rows - 1, fgOrder.Cols - 1) = Color.Cyan
-                vTypeName = vItemName
+                vTypeNameOld = vTypeName
 
             End If
 
             ' The leading tab leaves column 0 empty. Fields fill columns 1 to 9, column 10
             ' (order quantity) stays blank, and the trailing tab starts column 11.
             vLine = vbTab
+            vLine = vLine & vTypeNo & vbTab
+            vLine = vLine & vTypeName & vbTab
             vLine = vLine & vItemNo & vbTab
             vLine = vLine & vItemName & vbTab
-            vLine = vLine & cTypeName & vbTab
-            vLine = vLine & vTypeNo1 & vbTab
             vLine = vLine & vPriceCap & vbTab
             vLine = vLine & vPrice1 & vbTab
-            vLine = vLine & vItemCode & vbTab
             vLine = vLine & vKPType & vbTab
-            vLine = vLine & vST & vbTab & "" & vbTab
+            vLine = vLine & vItemType & vbTab
+            vLine = vLine & vItemCode & vbTab & "" & vbTab
             fgOrder.AddItem(vLine)
             fgOrder.RowData(fgOrder.Rows - 1) = vRemark
             ' Only the batch columns, from 11 to the last, are highlighted. Column 10 keeps
