@@ -11,7 +11,7 @@ Partial Public Class fmAP402
     ''' out.
     ''' </summary>
     Private Function LoadOrderFromDB(ByVal pvDate) As Boolean
-        Dim vItemName, vItem, vItemCd
+        Dim vOrderNo, vPos, vItemName
         Dim vQty As Decimal
         Dim tmpRS, tmpRS2 As FitsRS
         Dim i As Integer
@@ -36,30 +36,30 @@ Partial Public Class fmAP402
         If tmpRS.EOF Then GoTo L0
 
         Do While Not tmpRS.EOF
-            vItemName = tmpRS("OrderNo") & ""
-            vItem = InStr(1, vItemName, "-")
-            i = ValFS(Mid(vItemName, vItem + 1))
+            vOrderNo = tmpRS("OrderNo") & ""
+            vPos = InStr(1, vOrderNo, "-")
+            i = ValFS(Mid(vOrderNo, vPos + 1))
             ' The batch column comes from the number after the "-" in the order number. For
             ' example, a suffix of 3 gives column 10 + 3 = 13.
             i = FGORDER_Qty + i
             ' A batch number beyond the grid's columns shows a message and skips only that order.
             If i >= fgOrder.Cols Then
-                vMsg = _T("批次訂單無法載入:", "") & vItemName
+                vMsg = _T("批次訂單無法載入:", "") & vOrderNo
                 frmMsg.ShowMsg(vMsg, "", False)
                 GoTo L9
             End If
 
             vSQL = "Select itemName , Qty from PO_I "
-            vSQL = vSQL & " where orderno = " & QuotStr(vItemName, False)
+            vSQL = vSQL & " where orderno = " & QuotStr(vOrderNo, False)
             tmpRS2 = goFC.Execute(vSQL, 0)
             If tmpRS2.EOF Then GoTo L9
 
             Do While Not tmpRS2.EOF
-                vItemCd = tmpRS2("ItemName") & ""
+                vItemName = tmpRS2("ItemName") & ""
                 vQty = ValFS(tmpRS2("Qty") & "")
                 ' Item names are matched against column 4, searching from row 1. Lines whose item
                 ' is not in the grid are dropped without notice.
-                J = fgOrder.FindRow(vItemCd, 1, 4)
+                J = fgOrder.FindRow(vItemName, 1, 4)
                 If J > 0 Then
                     fgOrder(J, i) = vQty
                 End If
@@ -125,8 +125,8 @@ L1:
 
 
     Private Sub fgOrder_AfterRowColChange(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RangeEventArgs) Handles fgOrder.AfterRowColChange
-        Dim vItemTy As String
-        Dim vItemNm As String
+        Dim vTypeNo As String
+        Dim vItemName As String
         Dim tmpRS As FitsRS
 
         On Error Resume Next
@@ -149,14 +149,14 @@ L1:
 
         If fgOrder.RowData(e.NewRange.r1) = "T" Then Exit Sub
 
-        vItemTy = fgOrder.Item(e.NewRange.r1, 1)
-        vItemNm = fgOrder.Item(e.NewRange.r1, 4)
+        vTypeNo = fgOrder.Item(e.NewRange.r1, 1)
+        vItemName = fgOrder.Item(e.NewRange.r1, 4)
 
-        If vItemTy & "" <> "" And vItemNm & "" <> "" Then
+        If vTypeNo & "" <> "" And vItemName & "" <> "" Then
             vSQL = "Select * from MenuItem "
             ' Val keeps the type number numeric, and the item name goes through QuotStr.
-            vSQL = vSQL & " Where TypeNo = " & Val(vItemTy)
-            vSQL = vSQL & " And ItemName = " & QuotStr(vItemNm, False)
+            vSQL = vSQL & " Where TypeNo = " & Val(vTypeNo)
+            vSQL = vSQL & " And ItemName = " & QuotStr(vItemName, False)
             tmpRS = goFC.Execute(vSQL, 0)
             If Not tmpRS.EOF Then
                 vMsg = tmpRS("Remark") & ""
@@ -323,9 +323,9 @@ L1:
         Dim tmpFTP As FitsFTP
         Dim tmpRS As FitsRS
         Dim vStr As String = ""
-        Dim vFt1 As String, T As String
+        Dim vOrderNo As String, T As String
         Dim vArr
-        Dim vFileName As String
+        Dim vFolder As String
         Dim vFtpHost As String
         Dim vFtpUser As String
         Dim vFtpPass As String = ""
@@ -351,9 +351,9 @@ L1:
         tmpRS = goFC.Execute(vSQL, 0)
         If tmpRS.EOF Then GoTo L0
 
-        vFileName = App.Path & "\..\DAT"
-        If Not DirExists(vFileName) Then
-            vStr = _T(_T("檔案轉出目錄不存在:", ""), "") & vFileName
+        vFolder = App.Path & "\..\DAT"
+        If Not DirExists(vFolder) Then
+            vStr = _T(_T("檔案轉出目錄不存在:", ""), "") & vFolder
             frmMsg.ShowMsg(vStr, "", False)
             WriteLog(vStr)
             GoTo L0
@@ -366,15 +366,15 @@ L1:
         vArr = ""
 
         Do While Not tmpRS.EOF
-            vFt1 = tmpRS("OrderNo") & ""
+            vOrderNo = tmpRS("OrderNo") & ""
             ' For example, order "A-1" at store "S01" gives "POA-1_S01.txt".
-            vFile = "PO" & vFt1 & "_" & gStoreID & ".txt"
+            vFile = "PO" & vOrderNo & "_" & gStoreID & ".txt"
             vArr = vArr & "," & vFile
-            vFullFile = AddBackslash(vFileName, "\") & vFile
+            vFullFile = AddBackslash(vFolder, "\") & vFile
             ' A file left from an earlier run is removed before the new one is written.
             If FileExists(vFullFile) Then Kill(vFullFile)
 
-            GenPOFile(vFileName, vFt1)
+            GenPOFile(vFolder, vOrderNo)
 
             tmpRS.MoveNext()
         Loop
@@ -426,7 +426,7 @@ L1:
         ' Put File
         For Each T In vArr
             ' When PutFile returns False, the text shown is whatever vStr holds after the call.
-            If tmpFTP.PutFile(vFileName & "\" & T, T, vStr) = False Then
+            If tmpFTP.PutFile(vFolder & "\" & T, T, vStr) = False Then
                 vFail = vFail & vbCrLf & T & ":" & vStr
             Else
                 vStr = _T("上傳OK", "")
@@ -461,7 +461,7 @@ L1:
     Private Sub cmdFTPLoadOrder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFTPLoadOrder.Click
         Dim tmpFTP As FitsFTP
         Dim vStr As String = ""
-        Dim vFileName, vFile As String
+        Dim vFolder, vFile As String
         Dim vFtpHost, vFtpUser, vFtpDir As String
         Dim vSec As String
         Dim vField
@@ -488,7 +488,7 @@ L1:
         DoEvents()
 
         LoadItem()
-        vFileName = AddBackslash(App.Path & "\..\DAT", "\")
+        vFolder = AddBackslash(App.Path & "\..\DAT", "\")
         tmpFTP = New FitsFTP(vFtpHost, vFtpUser, GetSetting(vSec, "FTP", "FtpPassword"), "", "")
         Call tmpFTP.Open()
         If vFtpDir <> "" Then tmpFTP.ChDir(vFtpDir)
@@ -496,12 +496,12 @@ L1:
         ' Batch i's order is yyMMddS-i; a file not on the server is named and skipped.
         For i = FGORDER_Qty + 1 To fgOrder.Cols - 1
             vFile = "PO" & FormatFS(Trim(txtOrderDate.Text), "yyMMdd") & "S-" & (i - FGORDER_Qty) & "_" & gStoreID & ".txt"
-            If Not tmpFTP.GetFile(vFile, vFileName & vFile, vStr) Then
+            If Not tmpFTP.GetFile(vFile, vFolder & vFile, vStr) Then
                 DisplblMsg(lblMsg, vFile & ":" & vStr, 0)
                 Continue For
             End If
             ' Each line is OrderNo, ListNo, TypeNo, ItemName, Qty, Price, Amt (GenPOFile).
-            For Each vLine In IO.File.ReadAllLines(vFileName & vFile)
+            For Each vLine In IO.File.ReadAllLines(vFolder & vFile)
                 vField = Split(vLine, ",")
                 J = fgOrder.FindRow(vField(3), 1, 4)
                 If J > 0 Then fgOrder(J, i) = ValFS(vField(4))
