@@ -22,7 +22,7 @@ Partial Public Class fmAP402
         Dim vShipDate As Date = CVDate(txtOrderDate.Text)                   '--訂貨日期 開始查
         ' The range is half-open: the order date plus the next six days, and the end date itself
         ' is excluded.
-        Dim vOPDate As Date = DateAdd(DateInterval.Day, 7, vShipDate)      ' + 7 結束查
+        Dim vEndDate As Date = DateAdd(DateInterval.Day, 7, vShipDate)      ' + 7 結束查
 
         Dim i As Object
         Dim vOrderNo As Object
@@ -43,7 +43,7 @@ Partial Public Class fmAP402
 
         vSQL = "Select distinct ShipDate from po_I"         '查到訂貨量
         vSQL = vSQL & " Where ShipDate >= " & goFC.QuotDate(vShipDate)
-        vSQL = vSQL & "   and ShipDate < " & goFC.QuotDate(vOPDate)
+        vSQL = vSQL & "   and ShipDate < " & goFC.QuotDate(vEndDate)
         vSQL = vSQL & "   and itemname = " & QuotStr(vItemName, False)
         vSQL = vSQL & " order by ShipDate "
         mRs = goFC.Execute(vSQL, 0)
@@ -58,11 +58,11 @@ Partial Public Class fmAP402
         Dim dlg As New frmSelect
         Dim PO As Object = New Object(vBatchCount - 1) {}
         Dim vShipDate1 As Date = vShipDate
-        Dim vDate As Object
+        Dim vLine As Object
         Dim vPOQty As Object
 
         Dim vSumQty As Object
-        While vShipDate1 < vOPDate
+        While vShipDate1 < vEndDate
             ' Reset each day so that batch quantities from the previous day are not carried into a
             ' day that lacks some batches.
             For i = 0 To vBatchCount - 1
@@ -93,12 +93,12 @@ Partial Public Class fmAP402
                     mRs.MoveNext()
                 End While
 
-                vDate = vShipDate1
+                vLine = vShipDate1
                 For i = 0 To UBound(PO, 1)
-                    vDate = vDate & vbTab & PO(i)
+                    vLine = vLine & vbTab & PO(i)
                 Next
-                vDate = vDate & vbTab & vSumQty
-                dlg.fgList.AddItem(vDate)
+                vLine = vLine & vbTab & vSumQty
+                dlg.fgList.AddItem(vLine)
             End If
             vShipDate1 = DateAdd("d", 1, vShipDate1)
         End While
@@ -152,11 +152,11 @@ ErrorHandler:
         Dim vItemName As Object
         Dim i As Object
         For i = 1 To fgOrder.Rows - 1
-            vItemName = fgOrder.RowData(i)
+            vRemark = fgOrder.RowData(i)
             ' Only rows whose RowData starts with "NAS" are stock-controlled. The number after
             ' "NAS" is the target total, and rows below 1 are skipped.
-            If LeftFS(vItemName, 3) = "NAS" Then
-                vPOQty = Val(Mid(vItemName, 4))            '-- NAS 後為訂貨總量
+            If LeftFS(vRemark, 3) = "NAS" Then
+                vPOQty = Val(Mid(vRemark, 4))            '-- NAS 後為訂貨總量
                 If vPOQty >= 1 Then
                     POQtyOrder = 0
                     POQtyBlue = 0

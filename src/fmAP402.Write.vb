@@ -356,11 +356,11 @@ ErrorHandler:
 
         Dim oRS As FitsRS
         Dim vi As Integer
-        Dim vSericeNo As Integer
+        Dim vServiceNo As Integer
         Dim vTimeNo As Object
         Dim vH As Object
         Dim vM As Object
-        Dim vMsg As String
+        Dim vTime As String
 
         vi = fgOrder.Col
 
@@ -371,17 +371,17 @@ ErrorHandler:
             Exit Sub
         End If
 
-        vMsg = ""
+        vTime = ""
 
-        If frmNumKey.ShowInput(vMsg, _T("請輸入生產時間(四位數字)", ""), "") Then
+        If frmNumKey.ShowInput(vTime, _T("請輸入生產時間(四位數字)", ""), "") Then
             ' Input must be exactly four characters in HHMM form, so "0930" becomes "09:30". Any
             ' other length is ignored without a message.
-            If Len(vMsg) = 4 Then
-                If Not IsNumeric(vMsg) Then
+            If Len(vTime) = 4 Then
+                If Not IsNumeric(vTime) Then
                     Exit Sub
                 End If
-                vH = Mid(vMsg, 1, 2)
-                vM = Mid(vMsg, 3, 2)
+                vH = Mid(vTime, 1, 2)
+                vM = Mid(vTime, 3, 2)
 
                 ' The hour must be 0 to 23 and the minute 0 to 59. Out-of-range input exits
                 ' without a message.
@@ -392,16 +392,16 @@ ErrorHandler:
                     Exit Sub
                 End If
 
-                vMsg = vH & ":" & vM
+                vTime = vH & ":" & vM
 
-                vSericeNo = vi - FGORDER_Qty
-                If vSericeNo < 1 Then
+                vServiceNo = vi - FGORDER_Qty
+                If vServiceNo < 1 Then
                     Exit Sub
                 Else
-                    vTimeNo = CStr(vSericeNo)
+                    vTimeNo = CStr(vServiceNo)
                     ' The grid header changes before the database write. If the write fails, the
                     ' grid still shows the new time.
-                    fgOrder.Item(0, vi) = vMsg
+                    fgOrder.Item(0, vi) = vTime
 
                     ' The time is stored under the batch number, not the date, so it applies to
                     ' that batch number on every date. The code inserts the row the first time and
@@ -421,10 +421,10 @@ ErrorHandler:
 
                         vSQL = vSQL & " 'ProdTime' , "
                         vSQL = vSQL & QuotStr(vTimeNo, False) & ", "
-                        vSQL = vSQL & QuotStr(vMsg, False) & ", "
+                        vSQL = vSQL & QuotStr(vTime, False) & ", "
                         vSQL = vSQL & gGetDate & ") "
                     Else
-                        vSQL = "Update xxCode Set Dscp = " & QuotStr(vMsg, False)
+                        vSQL = "Update xxCode Set Dscp = " & QuotStr(vTime, False)
                         vSQL = vSQL & " Where CodeType = 'ProdTime'"
                         vSQL = vSQL & "   And Code = " & QuotStr(vTimeNo, False)
                     End If
