@@ -18,13 +18,13 @@ Partial Public Class fmAP402
         Dim dQryDate As Object
         Dim dField As Object
 
-        Dim Fr2850 As FitsRS
-        Dim Fr14 As FitsRS
+        Dim FrItem As FitsRS
+        Dim FrLookup As FitsRS
         Dim sTypeNo As Object
-        Dim MJ As Object
-        Dim iCol As Object
+        Dim iRow As Object
+        Dim iWidth As Object
         Dim frmP As frmPrint
-        Dim SumSumSum As Object
+        Dim dTotalAmt As Object
         Dim sTime1 As Object
         Dim sTime2 As Object
         Dim Amt As Object
@@ -35,16 +35,16 @@ Partial Public Class fmAP402
         Dim dProdQty As Object
         Dim dProdTotal As Object
         Dim dRmdQty As Object
-        Dim dSaleQty As Object
+        Dim dSlotRmdQty As Object
         Dim dPrice1 As Object
 
         sTypeNoSelect = ""
         If chkPrintSelect.Checked And fgType.Rows > 1 Then
             ' Row 0 is the header and column 1 holds the type number. The leading comma is
             ' stripped below.
-            For MJ = 1 To fgType.Rows - 1
-                If Not fgType.IsSelected(MJ) Then Continue For
-                sTypeNo = fgType(MJ, 1)
+            For iRow = 1 To fgType.Rows - 1
+                If Not fgType.IsSelected(iRow) Then Continue For
+                sTypeNo = fgType(iRow, 1)
                 sTypeNoSelect = sTypeNoSelect & "," & sTypeNo
             Next
             If sTypeNoSelect <> "" Then
@@ -82,8 +82,8 @@ Partial Public Class fmAP402
         STitle1 = STitle1 & "|" & ""
         STitleFG = STitleFG & "|" & "" & "|"
         STitle2 = STitle2 & _T("|Code|單價")
-        For MJ = 1 To fg0.Rows - 1
-            dField = fg0(MJ, 0)
+        For iRow = 1 To fg0.Rows - 1
+            dField = fg0(iRow, 0)
 
             sFG = sFG & "|^1350"
             sFM = sFM & "|^450|^450|^450"
@@ -104,7 +104,7 @@ Partial Public Class fmAP402
 
         ' Table width checked against the printable width. E.g. 4 slots give 2250 + 500 + 4*1350
         ' + 1500 + 1 = 9651.
-        iCol = 2250 + 500 + (fg0.Rows - 1) * 1350 + 1500 + 1
+        iWidth = 2250 + 500 + (fg0.Rows - 1) * 1350 + 1500 + 1
 
         ' With TableSep set below, "|" splits cells and ";" ends a row. Every row string must end
         ' with ";", and no cell text may contain either character.
@@ -125,7 +125,7 @@ Partial Public Class fmAP402
             .MarginRight = 300
 
             ' Orientation has to be settled before StartDoc.
-            If iCol > .PageWidth - .MarginLeft - .MarginRight Then
+            If iWidth > .PageWidth - .MarginLeft - .MarginRight Then
                 .Orientation = VSPrinter8Lib.OrientationSettings.orLandscape
             End If
             .StartDoc()
@@ -175,8 +175,8 @@ Partial Public Class fmAP402
             ' TypeNo changes.
             vSQL = vSQL & " Order by TypeNo , ItemNo "
             Console.WriteLine(vSQL)
-            Fr2850 = goFC.Execute(vSQL)
-            If Fr2850.EOF Then
+            FrItem = goFC.Execute(vSQL)
+            If FrItem.EOF Then
                 sRtn = _T("沒有可以統計的品項")
                 DisplblMsg(lblMsg, sRtn)
                 Exit Sub
@@ -193,13 +193,13 @@ Partial Public Class fmAP402
             Dim sTypeNoOld As Object
 
             sTypeNoOld = ""
-            SumSumSum = 0
+            dTotalAmt = 0
 
-            Do While Not Fr2850.EOF
-                sTypeNo = CStr(Fr2850("TypeNo") & "")
-                sItemName = CStr(Fr2850("ItemName") & "")
-                sItemCode = CStr(Fr2850("ItemCode") & "")
-                dPrice1 = CStr(Fr2850("Price1") & "")
+            Do While Not FrItem.EOF
+                sTypeNo = CStr(FrItem("TypeNo") & "")
+                sItemName = CStr(FrItem("ItemName") & "")
+                sItemCode = CStr(FrItem("ItemCode") & "")
+                dPrice1 = CStr(FrItem("Price1") & "")
 
                 dRmdQty = 0
                 dProdQty = 0
@@ -214,13 +214,13 @@ Partial Public Class fmAP402
                     vSQL = vSQL & " Where OPDate = " & goFC.QuotDate(dQryDate)
                     vSQL = vSQL & "   And ItemName = " & QuotStr(CType(sItemName, String))
                     vSQL = vSQL & "   And TypeNo = " & sTypeNo
-                    Fr14 = goFC.Execute(vSQL)
-                    If Not Fr14.EOF Then
-                        dProdQty = ValFS(CStr(Fr14("SumQty") & ""))
+                    FrLookup = goFC.Execute(vSQL)
+                    If Not FrLookup.EOF Then
+                        dProdQty = ValFS(CStr(FrLookup("SumQty") & ""))
                     End If
                     If dProdQty = 0 Then
                         ' MoveNext must come before Continue Do, or the loop never advances.
-                        Fr2850.MoveNext()
+                        FrItem.MoveNext()
                         Continue Do
                     End If
                 End If
@@ -229,11 +229,11 @@ Partial Public Class fmAP402
                 If sTypeNoOld = "" Or sTypeNoOld <> sTypeNo Then
                     vSQL = "Select TypeName From MenuType "
                     vSQL = vSQL & " Where TypeNo = " & sTypeNo
-                    Fr14 = goFC.Execute(vSQL)
-                    If Fr14.EOF Then
+                    FrLookup = goFC.Execute(vSQL)
+                    If FrLookup.EOF Then
                         STitle = ""
                     Else
-                        STitle = CStr(Fr14("TypeName") & "")
+                        STitle = CStr(FrLookup("TypeName") & "")
                     End If
 
                     STitle = STitle & ";"
@@ -244,11 +244,11 @@ Partial Public Class fmAP402
                 STitle = Space(2) & sItemName
                 STitle = STitle & "|" & sItemCode & "|" & dPrice1
 
-                dSaleQty = 0
+                dSlotRmdQty = 0
 
-                For MJ = 1 To fg0.Rows - 1
-                    sTime1 = fg0(MJ, 1)
-                    sTime2 = fg0(MJ, 2)
+                For iRow = 1 To fg0.Rows - 1
+                    sTime1 = fg0(iRow, 1)
+                    sTime2 = fg0(iRow, 2)
                     ' An empty end time means the slot runs to the end of the day.
                     If sTime2 = "" Then sTime2 = "23:59"
 
@@ -261,11 +261,11 @@ Partial Public Class fmAP402
                     ' both adjacent slots.
                     vSQL = vSQL & "   And OrderTime >= " & QuotStr(CType(sTime1, String))
                     vSQL = vSQL & "   And OrderTime <= " & QuotStr(CType(sTime2, String))
-                    Fr14 = goFC.Execute(vSQL)
-                    If Fr14.EOF Then
+                    FrLookup = goFC.Execute(vSQL)
+                    If FrLookup.EOF Then
                         dOrderQty = 0
                     Else
-                        dOrderQty = ValFS(CStr(Fr14("SumQty") & ""))
+                        dOrderQty = ValFS(CStr(FrLookup("SumQty") & ""))
                     End If
 
                     vSQL = "Select Sum(Qty) as SumQty From ProdI "
@@ -274,27 +274,27 @@ Partial Public Class fmAP402
                     vSQL = vSQL & "   And TypeNo = " & sTypeNo
                     vSQL = vSQL & "   And ProdTime >= " & QuotStr(CType(sTime1, String))
                     vSQL = vSQL & "   And ProdTime <= " & QuotStr(CType(sTime2, String))
-                    Fr14 = goFC.Execute(vSQL)
-                    If Fr14.EOF Then
+                    FrLookup = goFC.Execute(vSQL)
+                    If FrLookup.EOF Then
                         dProdQty = 0
                     Else
-                        dProdQty = ValFS(CStr(Fr14("SumQty") & ""))
+                        dProdQty = ValFS(CStr(FrLookup("SumQty") & ""))
                     End If
                     ' When checked, a slot's third column is that slot's production minus its
                     ' orders only. Otherwise it carries over from earlier slots. E.g. slot 1 made
                     ' 10 with 6 ordered and slot 2 made 5 with 7 ordered: checked shows 4 then -2,
                     ' unchecked shows 4 then 2.
                     If chkTimeNoTotal.Checked Then
-                        dSaleQty = dProdQty - dOrderQty
+                        dSlotRmdQty = dProdQty - dOrderQty
                     Else
-                        dSaleQty = dSaleQty + dProdQty - dOrderQty
+                        dSlotRmdQty = dSlotRmdQty + dProdQty - dOrderQty
                     End If
 
                     dProdTotal = dProdTotal + dProdQty
                     ' Always cumulative whatever chkTimeNoTotal says, so the whole-day leftover
                     ' equals the last slot's value in unchecked mode.
                     dRmdQty = dRmdQty + dProdQty - dOrderQty
-                    STitle = STitle & "|" & dProdQty & "|" & dOrderQty & "|" & dSaleQty
+                    STitle = STitle & "|" & dProdQty & "|" & dOrderQty & "|" & dSlotRmdQty
 
                     DoEvents()
                 Next
@@ -302,7 +302,7 @@ Partial Public Class fmAP402
                 ' Value is based on production, not sales. E.g. 12 made at a price of 35 gives
                 ' 420.
                 Amt = dProdTotal * dPrice1
-                SumSumSum = SumSumSum + Amt
+                dTotalAmt = dTotalAmt + Amt
                 STitle = STitle & "|" & dRmdQty & "|" & dProdTotal & "|" & Amt
                 STitle = STitle & ";"
                 sRtn = _T("查詢品項:") & sItemName
@@ -312,13 +312,13 @@ Partial Public Class fmAP402
                 .AddTable(sFT, "", STitle, "", "", True)
                 frmP.AddFGLine(STitle)
 
-                Fr2850.MoveNext()
+                FrItem.MoveNext()
             Loop
 
             .CurrentY = .CurrentY + 150
             .FontSize = 12
             .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings)
-            STitle = _T("[全日總產值]: ") & SumSumSum
+            STitle = _T("[全日總產值]: ") & dTotalAmt
             .Paragraph = STitle
             frmP.AddFGLine(STitle)
 
