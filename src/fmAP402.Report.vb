@@ -196,10 +196,10 @@ Partial Public Class fmAP402
             dTotalAmt = 0
 
             Do While Not FrItem.EOF
-                sTypeNo = CStr(FrItem("TypeNo") & "")
-                sItemName = CStr(FrItem("ItemName") & "")
-                sItemCode = CStr(FrItem("ItemCode") & "")
-                dPrice1 = CStr(FrItem("Price1") & "")
+                sTypeNo = FrItem("TypeNo") & ""
+                sItemName = FrItem("ItemName") & ""
+                sItemCode = FrItem("ItemCode") & ""
+                dPrice1 = FrItem("Price1") & ""
 
                 dRmdQty = 0
                 dProdQty = 0
@@ -212,11 +212,11 @@ Partial Public Class fmAP402
                 If chkPrintSkip0.Checked Then
                     vSQL = "Select Sum(Qty) as SumQty From ProdI "
                     vSQL = vSQL & " Where OPDate = " & goFC.QuotDate(dQryDate)
-                    vSQL = vSQL & "   And ItemName = " & QuotStr(CType(sItemName, String))
+                    vSQL = vSQL & "   And ItemName = " & QuotStr(sItemName)
                     vSQL = vSQL & "   And TypeNo = " & sTypeNo
                     FrLookup = goFC.Execute(vSQL)
                     If Not FrLookup.EOF Then
-                        dProdQty = ValFS(CStr(FrLookup("SumQty") & ""))
+                        dProdQty = ValFS(FrLookup("SumQty") & "")
                     End If
                     If dProdQty = 0 Then
                         ' MoveNext must come before Continue Do, or the loop never advances.
@@ -233,7 +233,7 @@ Partial Public Class fmAP402
                     If FrLookup.EOF Then
                         STitle = ""
                     Else
-                        STitle = CStr(FrLookup("TypeName") & "")
+                        STitle = FrLookup("TypeName") & ""
                     End If
 
                     STitle = STitle & ";"
@@ -254,31 +254,31 @@ Partial Public Class fmAP402
 
                     vSQL = "Select Sum(Qty) as SumQty From OrderI "
                     vSQL = vSQL & " Where OrderDate = " & goFC.QuotDate(dQryDate)
-                    vSQL = vSQL & "   And ItemName = " & QuotStr(CType(sItemName, String))
+                    vSQL = vSQL & "   And ItemName = " & QuotStr(sItemName)
                     vSQL = vSQL & "   And TypeNo = " & sTypeNo
                     ' Times are compared as text with both ends inclusive. Slot times must share
                     ' one zero-padded format, and an order exactly on a shared boundary counts in
                     ' both adjacent slots.
-                    vSQL = vSQL & "   And OrderTime >= " & QuotStr(CType(sTime1, String))
-                    vSQL = vSQL & "   And OrderTime <= " & QuotStr(CType(sTime2, String))
+                    vSQL = vSQL & "   And OrderTime >= " & QuotStr(sTime1)
+                    vSQL = vSQL & "   And OrderTime <= " & QuotStr(sTime2)
                     FrLookup = goFC.Execute(vSQL)
                     If FrLookup.EOF Then
                         dOrderQty = 0
                     Else
-                        dOrderQty = ValFS(CStr(FrLookup("SumQty") & ""))
+                        dOrderQty = ValFS(FrLookup("SumQty") & "")
                     End If
 
                     vSQL = "Select Sum(Qty) as SumQty From ProdI "
                     vSQL = vSQL & " Where OPDate = " & goFC.QuotDate(dQryDate)
-                    vSQL = vSQL & "   And ItemName = " & QuotStr(CType(sItemName, String))
+                    vSQL = vSQL & "   And ItemName = " & QuotStr(sItemName)
                     vSQL = vSQL & "   And TypeNo = " & sTypeNo
-                    vSQL = vSQL & "   And ProdTime >= " & QuotStr(CType(sTime1, String))
-                    vSQL = vSQL & "   And ProdTime <= " & QuotStr(CType(sTime2, String))
+                    vSQL = vSQL & "   And ProdTime >= " & QuotStr(sTime1)
+                    vSQL = vSQL & "   And ProdTime <= " & QuotStr(sTime2)
                     FrLookup = goFC.Execute(vSQL)
                     If FrLookup.EOF Then
                         dProdQty = 0
                     Else
-                        dProdQty = ValFS(CStr(FrLookup("SumQty") & ""))
+                        dProdQty = ValFS(FrLookup("SumQty") & "")
                     End If
                     ' When checked, a slot's third column is that slot's production minus its
                     ' orders only. Otherwise it carries over from earlier slots. E.g. slot 1 made
