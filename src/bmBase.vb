@@ -60,10 +60,6 @@ Public Module bmBase
         Application.DoEvents()
     End Sub
 
-    Public Function GetComputerName() As String
-        Return Environment.MachineName
-    End Function
-
     Public Function FileExists(ByVal pvFile As String) As Boolean
         Return IO.File.Exists(pvFile)
     End Function

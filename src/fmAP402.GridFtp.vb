@@ -333,7 +333,6 @@ L1:
         Dim vSec As String
         Dim vFullFile, vFile As String
         Dim vOrderDate
-        Dim vPassMode As String
         Dim vFail As String = ""
 
         On Error GoTo L1
@@ -391,9 +390,6 @@ L1:
         vFtpUser = GetSetting(vSec, "FTP", "FtpUserName")
         vFtpPass = GetSetting(vSec, "FTP", "FtpPassword")
         vFtpDir = GetSetting(vSec, "FTP", "SendDir")
-
-        'Ftp連線設定
-        vPassMode = GetSetting("BK3", "BKSendBHQ", "chkPassiveMode", "")
 
         ' The files are already written to DAT before the settings are checked.
         If vFtpHost = "" Then

@@ -214,8 +214,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim vMSG As String
-        Dim vEXE As String
-        vMSG = "" : vEXE = ""
+        vMSG = ""
 
         If FileExists(gLOGFile) Then
             OpenTxtFile(gLOGFile)
@@ -238,8 +237,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim vMSG As String
-        Dim vEXE As String
-        vMSG = "" : vEXE = ""
+        vMSG = ""
 
         If FileExists(gERRFile) Then
             OpenTxtFile(gERRFile)

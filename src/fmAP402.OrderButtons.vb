@@ -39,7 +39,6 @@ Partial Public Class fmAP402
         End If
 
         Dim vItemName As Object = fgOrder.Item(vOrderRow, 4)
-        Dim vTypeNo As Object = fgOrder.Item(vOrderRow, 1)
 
         vSQL = "Select distinct ShipDate from po_I"         '查到訂貨量
         vSQL = vSQL & " Where ShipDate >= " & goFC.QuotDate(vShipDate)

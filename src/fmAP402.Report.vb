@@ -3,7 +3,6 @@ Partial Public Class fmAP402
 
     Private Sub cmdPrintRptF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintRptF.Click
         On Error GoTo ErrHand
-        Dim S As String = ""
         Dim sRtn As String = ""
 
         Dim sFG As Object
@@ -350,8 +349,6 @@ ErrHand:
 
     Private Sub txtQryDate_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtQryDate.DoubleClick
         On Error GoTo ErrHand
-        Dim sInput As String = ""
-        Dim S As String = ""
         Dim tb As TextBox
         tb = CType(sender, TextBox)
         ' Cancelling the picker leaves the text unchanged.
@@ -370,8 +367,6 @@ ErrHand:
 
     Private Sub txtOrderDate_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtOrderDate.DoubleClick
         On Error GoTo ErrHand
-        Dim sInput As String = ""
-        Dim S As String = ""
         Dim tb As TextBox
         tb = CType(sender, TextBox)
         If Not frmDate.PickDate() Then

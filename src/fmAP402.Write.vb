@@ -21,18 +21,11 @@ Partial Public Class fmAP402
         Dim vi As Integer
         Dim vPriceCap As Object
         Dim vKPType As Object
-        Dim vRemark As Object
         Dim vSubTotal As Object
         Dim vNum As Object, vPrice As Object
         Dim vItemCode As Object, vItemType As Object
         Dim vItemName As Object, vTypeNo As Object, vTypeName As Object
         Dim rowi As Object
-        Dim vPOSID As Object
-
-        vPOSID = GetSetting("BK3", "SYS", "POSID", "")
-        If vPOSID = "" Then
-            vPOSID = Mid(bmBase.GetComputerName, 1, 4)
-        End If
 
         o = New PO_H
         oi = New PO_I
@@ -137,7 +130,6 @@ Partial Public Class fmAP402
                     vItemName = Trim(fgOrder(rowi, 4))
                     vTypeName = Trim(fgOrder(rowi, 2))
                     vKPType = Trim(fgOrder(rowi, 7))
-                    vRemark = Trim(fgOrder(rowi, 8))
                     vItemCode = Trim(fgOrder(rowi, 9))
                     vPriceCap = Trim(fgOrder(rowi, 5))
                     vPrice = Val(fgOrder(rowi, 6))
@@ -207,10 +199,7 @@ ErrorHandler:
         Dim oH As PRODH
         Dim oI As PRODI
         Dim vService As Object
-        Dim vFileName As Object
         Dim vi As Object
-        Dim vPriceCap As Object
-        Dim vRemark As Object
         Dim vSubTotal As Object
         Dim vNum As Object, vList As Object
         Dim vPrice As Object
@@ -221,8 +210,6 @@ ErrorHandler:
 
         For vi = 11 To fgOrder.Cols - 1
             vService = "-" & CStr(vi - FGORDER_Qty)
-
-            vFileName = bmBase.FormatFS(pvOrderDate, "yyMMdd") & "S" & pvStoreID & vService & ".txt"
 
             oH.OPDate = pvOrderDate
             oH.POSID = gPOSID
@@ -282,19 +269,13 @@ ErrorHandler:
                     Dim vItemName As Object
                     Dim vTypeNo As Object
                     Dim vItemType As Object
-                    Dim vTypeName As Object
-                    Dim vKPType As Object
                     Dim vItemCode As Object
 
                     vTypeNo = Trim(fgOrder.Item(rowi, 1))
 
                     vItemName = Trim(fgOrder.Item(rowi, 4))
 
-                    vTypeName = Trim(fgOrder.Item(rowi, 2))
-                    vKPType = Trim(fgOrder.Item(rowi, 7))
-                    vRemark = Trim(fgOrder.Item(rowi, 8))
                     vItemCode = Trim(fgOrder.Item(rowi, 9))
-                    vPriceCap = Trim(fgOrder.Item(rowi, 5))
                     vPrice = Val(fgOrder.Item(rowi, 6))
 
                     vSQL = "Select ItemType , ItemCode , Price1 from MenuItem "
