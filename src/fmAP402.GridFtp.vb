@@ -59,7 +59,7 @@ Partial Public Class fmAP402
                 vQty = ValFS(tmpRS2("Qty") & "")
                 ' Item names are matched against column 4, searching from row 1. Lines whose item
                 ' is not in the grid are dropped without notice.
-                J = fgOrder.FindRow(vItemName, 1, 4)
+                J = fgOrder.FindRow(vItemName, 1, FGORDER_ItemName)
                 If J > 0 Then
                     fgOrder(J, i) = vQty
                 End If
@@ -138,19 +138,23 @@ L1:
         If e.NewRange.r1 = e.OldRange.r1 Then Exit Sub
         If fgOrder.RowData(e.NewRange.r1) <> "T" Then
             ' Highlight the new row from the item name through the total.
-            fgOrder.Cell(CellPropertySettings.flexcpBackColor, e.NewRange.r1, 4, e.NewRange.r1, FGORDER_Qty) = &HFFFF80
-            fgOrder.Cell(CellPropertySettings.flexcpFontBold, e.NewRange.r1, 4, e.NewRange.r1, 4) = True
+            fgOrder.Cell(CellPropertySettings.flexcpBackColor, _
+                         e.NewRange.r1, FGORDER_ItemName, e.NewRange.r1, FGORDER_Qty) = &HFFFF80
+            fgOrder.Cell(CellPropertySettings.flexcpFontBold, _
+                         e.NewRange.r1, FGORDER_ItemName, e.NewRange.r1, FGORDER_ItemName) = True
         End If
         ' Undo the highlight on the row just left.
         If fgOrder.RowData(e.OldRange.r1) <> "T" Then
-            fgOrder.Cell(CellPropertySettings.flexcpBackColor, e.OldRange.r1, 4, e.OldRange.r1, FGORDER_Qty) = -2147483643
-            fgOrder.Cell(CellPropertySettings.flexcpFontBold, e.OldRange.r1, 4, e.OldRange.r1, 4) = False
+            fgOrder.Cell(CellPropertySettings.flexcpBackColor, _
+                         e.OldRange.r1, FGORDER_ItemName, e.OldRange.r1, FGORDER_Qty) = -2147483643
+            fgOrder.Cell(CellPropertySettings.flexcpFontBold, _
+                         e.OldRange.r1, FGORDER_ItemName, e.OldRange.r1, FGORDER_ItemName) = False
         End If
 
         If fgOrder.RowData(e.NewRange.r1) = "T" Then Exit Sub
 
-        vTypeNo = fgOrder.Item(e.NewRange.r1, 1)
-        vItemName = fgOrder.Item(e.NewRange.r1, 4)
+        vTypeNo = fgOrder.Item(e.NewRange.r1, FGORDER_TypeNo)
+        vItemName = fgOrder.Item(e.NewRange.r1, FGORDER_ItemName)
 
         If vTypeNo & "" <> "" And vItemName & "" <> "" Then
             vSQL = "Select * from MenuItem "
@@ -273,8 +277,8 @@ L1:
                         End If
                     End If
                     ' Scrolls so the current row stays 10 rows below the top.
-                    If fgOrder.Row > FGORDER_Qty Then
-                        fgOrder.TopRow = fgOrder.Row - FGORDER_Qty
+                    If fgOrder.Row > 10 Then
+                        fgOrder.TopRow = fgOrder.Row - 10
                     End If
                 ElseIf fgOrder.Col < fgOrder.Cols - 1 Then
                     fgOrder.Row = 2
@@ -499,7 +503,7 @@ L1:
             ' Each line is OrderNo, ListNo, TypeNo, ItemName, Qty, Price, Amt (GenPOFile).
             For Each vLine In IO.File.ReadAllLines(vFolder & vFile)
                 vField = Split(vLine, ",")
-                J = fgOrder.FindRow(vField(3), 1, 4)
+                J = fgOrder.FindRow(vField(3), 1, FGORDER_ItemName)
                 If J > 0 Then fgOrder(J, i) = ValFS(vField(4))
             Next
         Next

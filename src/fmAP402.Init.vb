@@ -110,14 +110,14 @@ Partial Public Class fmAP402
             FGSetHeader(fgOrder, vST)
             ' Only column 0, column 4, the order quantity column and the batch columns stay
             ' visible.
-            .ColHidden(1) = True : .ColHidden(3) = True : .ColHidden(2) = True
-            .ColHidden(7) = True : .ColHidden(8) = True : .ColHidden(9) = True
-            .ColHidden(6) = True
-            .ColHidden(5) = True
+            .ColHidden(FGORDER_TypeNo) = True : .ColHidden(FGORDER_ItemNo) = True : .ColHidden(FGORDER_TypeName2) = True
+            .ColHidden(FGORDER_KPType) = True : .ColHidden(FGORDER_Itemtype) = True : .ColHidden(FGORDER_Itemcode) = True
+            .ColHidden(FGORDER_Price) = True
+            .ColHidden(FGORDER_PriceCap) = True
 
-            .ColWidth(0) = 60
+            .ColWidth(FGORDER_TypeName) = 60
 
-            .ColWidth(4) = 450
+            .ColWidth(FGORDER_ItemName) = 450
 
 
             .ColWidth(FGORDER_Qty) = 60

@@ -38,7 +38,7 @@ Partial Public Class fmAP402
             Exit Sub
         End If
 
-        Dim vItemName As Object = fgOrder.Item(vOrderRow, 4)
+        Dim vItemName As Object = fgOrder.Item(vOrderRow, FGORDER_ItemName)
 
         vSQL = "Select distinct ShipDate from po_I"         '查到訂貨量
         vSQL = vSQL & " Where ShipDate >= " & goFC.QuotDate(vShipDate)
@@ -164,8 +164,8 @@ ErrorHandler:
                     POQtyGreenLow = 0
                     POQtyWaste = 0
                     POQtyGreenLow2 = 0
-                    vTypeNo = Val(fgOrder.Item(i, 1))
-                    vItemName = fgOrder.Item(i, 4)
+                    vTypeNo = Val(fgOrder.Item(i, FGORDER_TypeNo))
+                    vItemName = fgOrder.Item(i, FGORDER_ItemName)
 
                     '--將調貨/叫貨於今日內到貨者計入
                     vSQL = "Select DelMark, sum(qty) as SumQty " & " from orderi "

@@ -126,13 +126,13 @@ Partial Public Class fmAP402
                     ' gaps.
                     vList = vList + 1
 
-                    vTypeNo = Trim(fgOrder(rowi, 1))
-                    vItemName = Trim(fgOrder(rowi, 4))
-                    vTypeName = Trim(fgOrder(rowi, 2))
-                    vKPType = Trim(fgOrder(rowi, 7))
-                    vItemCode = Trim(fgOrder(rowi, 9))
-                    vPriceCap = Trim(fgOrder(rowi, 5))
-                    vPrice = Val(fgOrder(rowi, 6))
+                    vTypeNo = Trim(fgOrder(rowi, FGORDER_TypeNo))
+                    vItemName = Trim(fgOrder(rowi, FGORDER_ItemName))
+                    vTypeName = Trim(fgOrder(rowi, FGORDER_TypeName2))
+                    vKPType = Trim(fgOrder(rowi, FGORDER_KPType))
+                    vItemCode = Trim(fgOrder(rowi, FGORDER_Itemcode))
+                    vPriceCap = Trim(fgOrder(rowi, FGORDER_PriceCap))
+                    vPrice = Val(fgOrder(rowi, FGORDER_Price))
 
                     vSQL = "Select ItemType , ItemCode , Price1 from MenuItem "
                     vSQL = vSQL & " Where TypeNo = " & Val(vTypeNo)
@@ -271,12 +271,12 @@ ErrorHandler:
                     Dim vItemType As Object
                     Dim vItemCode As Object
 
-                    vTypeNo = Trim(fgOrder.Item(rowi, 1))
+                    vTypeNo = Trim(fgOrder.Item(rowi, FGORDER_TypeNo))
 
-                    vItemName = Trim(fgOrder.Item(rowi, 4))
+                    vItemName = Trim(fgOrder.Item(rowi, FGORDER_ItemName))
 
-                    vItemCode = Trim(fgOrder.Item(rowi, 9))
-                    vPrice = Val(fgOrder.Item(rowi, 6))
+                    vItemCode = Trim(fgOrder.Item(rowi, FGORDER_Itemcode))
+                    vPrice = Val(fgOrder.Item(rowi, FGORDER_Price))
 
                     vSQL = "Select ItemType , ItemCode , Price1 from MenuItem "
                     vSQL = vSQL & " Where TypeNo = " & Val(vTypeNo)

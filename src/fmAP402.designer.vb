@@ -113,7 +113,7 @@ Partial Class fmAP402
         Me.cmdExit.Location = New System.Drawing.Point(680, 1)
         Me.cmdExit.Name = "cmdExit"
         Me.cmdExit.Size = New System.Drawing.Size(108, 35)
-        Me.cmdExit.TabIndex = FGORDER_Qty
+        Me.cmdExit.TabIndex = 10
         Me.cmdExit.Text = "結束"
         Me.cmdExit.UseVisualStyleBackColor = True
         '
@@ -540,7 +540,7 @@ Partial Class fmAP402
         Me.fgProdRpt.ExtendLastCol = True
         Me.fgProdRpt.FixedCols = 0
         Me.fgProdRpt.GridColorFixed = System.Drawing.SystemColors.ControlDark
-        Me.fgProdRpt.Location = New System.Drawing.Point(FGORDER_Qty, 305)
+        Me.fgProdRpt.Location = New System.Drawing.Point(10, 305)
         Me.fgProdRpt.Name = "fgProdRpt"
         Me.fgProdRpt.NodeClosedPicture = Nothing
         Me.fgProdRpt.NodeOpenPicture = Nothing
