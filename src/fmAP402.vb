@@ -29,11 +29,11 @@ Partial Public Class fmAP402
     '=======================================================
     'fgOrder FlexGrid Constants
     '=======================================================
-    Const FGORDER_TypeName = 0
     ''' <summary>
     ''' These are the fgOrder column indexes 0 to 10. Any code reading cells through them depends on
     ''' this order matching the grid's columns, so change both together.
     ''' </summary>
+    Const FGORDER_TypeName = 0
     Const FGORDER_TypeNo = 1
     Const FGORDER_TypeName2 = 2
     Const FGORDER_ItemNo = 3
@@ -46,11 +46,11 @@ Partial Public Class fmAP402
     '=======================================================
     'HOSt constant
     '=======================================================
-    Const Host_BHQ = 0
     ''' <summary>
     ''' Host selectors. The two values must stay distinct for code comparing against them to tell
     ''' the hosts apart.
     ''' </summary>
+    Const Host_BHQ = 0
     Const Host_BK35 = 1
 
     Dim mvIDMENUTitle
