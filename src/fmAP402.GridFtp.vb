@@ -356,7 +356,7 @@ L1:
 
         vFolder = App.Path & "\..\DAT"
         If Not DirExists(vFolder) Then
-            vStr = _T(_T("檔案轉出目錄不存在:", ""), "") & vFolder
+            vStr = _T("檔案轉出目錄不存在:", "") & vFolder
             frmMsg.ShowMsg(vStr, "", False)
             WriteLog(vStr)
             GoTo L0
