@@ -400,9 +400,7 @@ ErrorHandler:
     ''' The clock overwrites the user ID shown in lblMode. The timer is created disabled.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Dim vST As String
-        vST = Format(Now(), "HH:mm:ss")
-        lblMode.Text = vST
+        lblMode.Text = Format(Now(), "HH:mm:ss")
     End Sub
 
     Private Sub cmdViewLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

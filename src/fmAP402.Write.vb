@@ -431,10 +431,7 @@ ErrorHandler:
 
         ' Nothing is loaded if the date picker is cancelled.
         If frmDate.PickDate("", "") Then
-            Dim vOrderDate As Object
-            vOrderDate = frmDate.DatePicked
-
-            LoadOrderFromDB(vOrderDate)
+            LoadOrderFromDB(frmDate.DatePicked)
         End If
 ExitHere:
         On Error Resume Next
